@@ -156,7 +156,7 @@ Public Class MainForm
         Dim i As Int32
         Dim strOutputList As String
 
-        For i = 0 To adoResultReader.FieldCount - 2
+        For i = 1 To adoResultReader.FieldCount - 1
             strOutputList = strOutputList & (adoResultReader.GetName(i) & "=" & adoResultReader.Item(i).ToString & "; ")
         Next
         ' Drops the trailing "; ", so "A=1; B=2; " becomes "A=1; B=2".
