@@ -9,7 +9,7 @@ Imports System.Text.RegularExpressions
 Namespace Global.System.Data.OleDb
 
     Public Class OleDbConnection
-        Public ConnectionString As String
+        Public Property ConnectionString As String
         Friend Odbc As OdbcConnection
 
         ' Initial Catalog is the database, User ID the user and Data Source the server, for which
