@@ -17,11 +17,12 @@ Namespace Global.System.Data.OleDb
         Public Sub Open()
             Dim oleDb As New DbConnectionStringBuilder()
             Dim odbcString As New OdbcConnectionStringBuilder()
+            Dim port As String = Environment.GetEnvironmentVariable("PGPORT")
             oleDb.ConnectionString = ConnectionString
             odbcString.Driver = "PostgreSQL Unicode"
             odbcString("Server") = If(Environment.GetEnvironmentVariable("PGHOST"), oleDb("Data Source"))
-            If Environment.GetEnvironmentVariable("PGPORT") IsNot Nothing Then
-                odbcString("Port") = Environment.GetEnvironmentVariable("PGPORT")
+            If port IsNot Nothing Then
+                odbcString("Port") = port
             End If
             odbcString("Database") = oleDb("Initial Catalog")
             odbcString("Uid") = oleDb("User ID")

@@ -1,4 +1,3 @@
-Imports System.Collections.Generic
 Imports System.Data
 Imports System.Linq
 Imports System.Windows.Forms
