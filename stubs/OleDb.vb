@@ -44,7 +44,7 @@ Namespace Global.System.Data.OleDb
             Select Case procedureCall.Groups(1).Value.ToLowerInvariant()
                 Case "sp_tables"
                     Command.CommandText = "SELECT table_name AS ""TABLE_NAME"" FROM information_schema.tables" & _
-                        " WHERE table_schema = current_schema() AND table_type = 'BASE TABLE' ORDER BY table_name"
+                        " WHERE table_schema = current_schema() AND table_type IN ('BASE TABLE', 'VIEW') ORDER BY table_name"
                     Return
                 Case "sp_columns"
                     ' DATA_TYPE is the ODBC type code that SQL Server reports for the column.

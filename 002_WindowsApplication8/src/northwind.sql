@@ -25,6 +25,9 @@ CREATE TABLE order_details (
   discount real,
   PRIMARY KEY (orderid, productid)
 );
+CREATE VIEW "sales by order" AS
+  SELECT d.orderid, sum(p.unitprice * d.quantity * (1 - d.discount)) AS subtotal
+  FROM order_details d JOIN products p ON p.productid = d.productid GROUP BY d.orderid;
 INSERT INTO customers VALUES
   ('ALFKI', 'Alfreds Futterkiste', 'Berlin', 'Pays by card'),
   ('BONAP', 'Bon app''', 'Marseille', 'Orders every month'),

@@ -42,10 +42,15 @@ Public Class MainFormTests
 
     Private Shared Sub WithMainForm(ByVal steps As Action(Of MainForm))
         Dim form As New MainForm()
+        ' An error box from the program waits for a click: close it, so that the test fails on what
+        ' the form shows instead of hanging.
+        Dim closer As New Timer With {.Interval = 200, .Enabled = True}
+        AddHandler closer.Tick, Sub() Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Modal).ToList().ForEach(Sub(f) f.Close())
         form.Show()
         Try
             steps(form)
         Finally
+            closer.Dispose()
             For Each open As Form In Application.OpenForms.Cast(Of Form)().ToArray()
                 open.Close()
             Next
@@ -55,7 +60,7 @@ Public Class MainFormTests
     <Fact>
     Public Sub StartListsTheTables()
         WithMainForm(Sub(form)
-                         Assert.Equal({"customers", "order_details", "orders", "products"}, Items(form, "clbxTables"))
+                         Assert.Equal({"customers", "order_details", "orders", "products", "sales by order"}, Items(form, "clbxTables"))
                      End Sub)
     End Sub
 
