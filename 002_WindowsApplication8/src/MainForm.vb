@@ -159,8 +159,11 @@ Public Class MainForm
         For i = 1 To adoResultReader.FieldCount - 1
             strOutputList = strOutputList & (adoResultReader.GetName(i) & "=" & adoResultReader.Item(i).ToString & "; ")
         Next
-        ' Drops the trailing "; ", so "A=1; B=2; " becomes "A=1; B=2".
-        strOutputList = Mid(strOutputList, 1, Len(strOutputList) - 2)
+        ' Drops the trailing "; ", so "A=1; B=2; " becomes "A=1; B=2". A row with no key fields has
+        ' none to drop.
+        If Len(strOutputList) > 0 Then
+            strOutputList = Mid(strOutputList, 1, Len(strOutputList) - 2)
+        End If
         frmResults.AddRow(strTable, strCol, strOutputList, adoResultReader.Item(strCol).ToString)
     End Sub
 
