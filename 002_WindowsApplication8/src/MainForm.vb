@@ -212,15 +212,19 @@ Public Class MainForm
         Dim FiveMins As TimeSpan
         Dim ErrDesc As Exception
 
+        ' Table, column and key names go in double quotes, with any double quote inside them doubled,
+        ' so that a name holding a space stays one name.
+        strTable = """" & Replace(strTable, """", """""") & """"
+        strCol = """" & Replace(strCol, """", """""") & """"
         strSelect = "SELECT " & strCol & ", "
         Try
             While adoPKReader.Read
-                strSelect = strSelect & adoPKReader.Item("COLUMN_NAME").ToString & ", "
+                strSelect = strSelect & """" & Replace(adoPKReader.Item("COLUMN_NAME").ToString, """", """""") & """, "
             End While
         Catch ErrDesc
             MsgBox(ErrDesc.ToString)
         End Try
-        ' Drops the trailing ", ". With no key columns, "SELECT Name, " becomes "SELECT Name".
+        ' Drops the trailing ", ". With no key columns, SELECT "Name", becomes SELECT "Name".
         strSelect = Mid(strSelect, 1, Len(strSelect) - 2)
         strSelect = strSelect & " FROM " & strTable & " WHERE " & strCol
 

@@ -99,6 +99,7 @@ Public Class MainFormTests
                                       Search(form, "customers:companyname:12", "app'"))
                          Assert.Equal({"order_details|quantity|orderid=10250; productid=3|15"},
                                       Search(form, "order_details:quantity:5", "15"))
+                         Assert.Equal({"sales by order|orderid||10249"}, Search(form, "sales by order:orderid:4", "10249"))
                          Assert.Equal({"products|unitprice|productid=4|22.35"},
                                       Search(form, "products:unitprice:6", "22.352"))
                          Assert.Equal({"orders|orderdate|orderid=10249|" & New Date(2026, 7, 5, 14, 30, 0).ToString()},
