@@ -94,7 +94,7 @@ Public Class MainForm
             Case "REAL NUMBER"
                 Return ((intDataType = -7 Or intDataType = -6 Or (intDataType >= 1 And intDataType <= 7)))
             Case "DATE/TIME"
-                Return ((intDataType = 2 Or intDataType = 11))
+                Return ((intDataType = 11))
             Case Else
                 Return False
         End Select
