@@ -9,7 +9,7 @@ cd "$(dirname "$0")"
 web=$!
 trap 'kill $web 2>/dev/null || true; wait $web 2>/dev/null || true' EXIT
 for _ in $(seq 60); do
-  curl -s -o /dev/null http://127.0.0.1:8091/WebServiceCachingExample.asmx && break
+  curl -sf -o /dev/null http://127.0.0.1:8091/WebServiceCachingExample.asmx && break
   sleep 1
 done
 kill -0 $web
