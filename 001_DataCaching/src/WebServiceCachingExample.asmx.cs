@@ -55,18 +55,17 @@ namespace DataCaching
 		[WebMethod]
 		public string GetCourses(int intMaximumAgeInSeconds)
 		{						
-			DateTime intCacheMaximumAgeDT;
-			TimeSpan sp;
+			DateTime dtCacheExpiry;
 			// Check whether the data is in the cache
 			if (Application.Get("InfoCoursesCache") != null)
 			{
-				intCacheMaximumAgeDT = System.Convert.ToDateTime(Application.Get("InfoCoursesCacheTimestamp"));
+				dtCacheExpiry = System.Convert.ToDateTime(Application.Get("InfoCoursesCacheTimestamp"));
 				// Worked example: stored at 10:00:00 with a max age of 60 gives an expiry of
 				// 10:01:00, so a call at 10:01:01 reloads.
-				intCacheMaximumAgeDT = intCacheMaximumAgeDT.AddSeconds(intMaximumAgeInSeconds);
+				dtCacheExpiry = dtCacheExpiry.AddSeconds(intMaximumAgeInSeconds);
 				// Compare is positive only once now is strictly past the expiry, so a max age of
 				// zero reloads on nearly every call and a negative age always reloads.
-				if (System.DateTime.Compare(System.DateTime.Now, intCacheMaximumAgeDT) > 0)
+				if (System.DateTime.Compare(System.DateTime.Now, dtCacheExpiry) > 0)
 				{
 					//The cached data is expired (maximum age reached)
 					ExecuteCoursesQuery();
