@@ -209,7 +209,7 @@ Public Class MainForm
         Dim strSelect As String
         Dim dtSearchValue As Date
         Dim dblSearchValue As Double
-        Dim FiveMins As TimeSpan
+        Dim tsOffset As TimeSpan
         Dim ErrDesc As Exception
 
         ' Table, column and key names go in double quotes, with any double quote inside them doubled,
@@ -246,25 +246,24 @@ Public Class MainForm
                 End Try
             Case Is = 6, 7
                 Try
-                    Dim x As Double
-                    x = Convert.ToDouble(txtSearchValue.Text)
+                    dblSearchValue = Convert.ToDouble(txtSearchValue.Text)
                     ' Matches within 0.005 either side, so 3.14 searches 3.135 to 3.145.
-                    x = x - 0.005
-                    strSelect = strSelect & ">=" & x.ToString & " AND " & strCol
-                    x = x + 0.01
-                    strSelect = strSelect & "<=" & x.ToString
+                    dblSearchValue = dblSearchValue - 0.005
+                    strSelect = strSelect & ">=" & dblSearchValue.ToString & " AND " & strCol
+                    dblSearchValue = dblSearchValue + 0.01
+                    strSelect = strSelect & "<=" & dblSearchValue.ToString
                 Catch
                     strSelect = "" 'return the empty string
                 End Try
             Case Is = 11
                 Try
                     dtSearchValue = Convert.ToDateTime(txtSearchValue.Text)
-                    FiveMins = TimeSpan.FromMinutes(1) 'Create 1 minute timespan
+                    tsOffset = TimeSpan.FromMinutes(1) 'Create 1 minute timespan
                     ' One minute back, then two minutes forward, so 10:00 searches 9:59 to 10:01.
-                    dtSearchValue = dtSearchValue.Subtract(FiveMins)
+                    dtSearchValue = dtSearchValue.Subtract(tsOffset)
                     strSelect = strSelect & ">='" & dtSearchValue.ToString & "' AND "
-                    FiveMins = TimeSpan.FromMinutes(2) 'Create 2 minutes timespan
-                    dtSearchValue = dtSearchValue.Add(FiveMins)
+                    tsOffset = TimeSpan.FromMinutes(2) 'Create 2 minutes timespan
+                    dtSearchValue = dtSearchValue.Add(tsOffset)
                     strSelect = strSelect & strCol & "<='" & dtSearchValue.ToString & "'"
                 Catch
                     strSelect = "" 'return the empty string
