@@ -188,14 +188,12 @@ Public Class MainForm
     ''' </summary>
     Private Function GetPK(ByVal strTable As String) As System.Data.OleDb.OleDbDataReader
         Dim cmdSearchCommand As System.Data.OleDb.OleDbCommand
-        Dim drPK As Data.OleDb.OleDbDataReader
         Dim ErrDesc As System.Exception
 
         cmdSearchCommand = New System.Data.OleDb.OleDbCommand("exec sp_pkeys @table_name='" & Replace(strTable, "'", "''") & "'", Me.ADOConnection1)
 
         Try
-            drPK = cmdSearchCommand.ExecuteReader()
-            Return drPK
+            Return cmdSearchCommand.ExecuteReader()
         Catch ErrDesc
             MsgBox(ErrDesc.ToString)
         End Try
@@ -233,7 +231,7 @@ Public Class MainForm
             Case Is = -10, -9, -1, 12
                 ' Substring match; a quote in the value is doubled, so O'Brien is sent as
                 ' 'O''Brien'.
-                strSelect = strSelect & " LIKE '%" & Replace(txtSearchValue.Text.ToString, "'", "''") & "%'"
+                strSelect = strSelect & " LIKE '%" & Replace(txtSearchValue.Text, "'", "''") & "%'"
             Case Is = -7, -6, 1, 2, 3, 4, 5
                 Try
                     Dim i As Int64
