@@ -59,7 +59,7 @@ Public Class MainForm
                 dr = cmd.ExecuteReader()
                 Try
                     While dr.Read
-                        If CheckDataType(CInt(dr.Item("DATA_TYPE").ToString())) Then
+                        If CheckDataType(CInt(dr.Item("DATA_TYPE"))) Then
                             ' Stored as "table:column:typecode", which ParseSelection splits apart
                             ' again.
                             strColStringTableColData = strTable & ":" & dr.Item("COLUMN_NAME").ToString() & ":" & dr.Item("DATA_TYPE").ToString()
