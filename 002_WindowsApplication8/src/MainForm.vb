@@ -210,14 +210,13 @@ Public Class MainForm
         Dim tsOffset As TimeSpan
         Dim ErrDesc As Exception
 
-        ' Table, column and key names go in double quotes, with any double quote inside them doubled,
-        ' so that a name holding a space stays one name.
-        strTable = """" & Replace(strTable, """", """""") & """"
-        strCol = """" & Replace(strCol, """", """""") & """"
+        ' Table, column and key names are quoted, so that a name holding a space stays one name.
+        strTable = QuoteName(strTable)
+        strCol = QuoteName(strCol)
         strSelect = "SELECT " & strCol & ", "
         Try
             While adoPKReader.Read
-                strSelect = strSelect & """" & Replace(adoPKReader.Item("COLUMN_NAME").ToString, """", """""") & """, "
+                strSelect = strSelect & QuoteName(adoPKReader.Item("COLUMN_NAME").ToString) & ", "
             End While
         Catch ErrDesc
             MsgBox(ErrDesc.ToString)
@@ -272,6 +271,13 @@ Public Class MainForm
         Return strSelect
     End Function
 
+
+    ''' <summary>
+    ''' Puts a table or column name in double quotes, with any double quote inside it doubled.
+    ''' </summary>
+    Private Function QuoteName(ByVal strName As String) As String
+        Return """" & Replace(strName, """", """""") & """"
+    End Function
 
     Private Sub butUpdateColumnList_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butUpdateColumnList.Click
         RefreshColumnList()
